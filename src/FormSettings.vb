@@ -1,0 +1,102 @@
+Public Class FormSettings
+
+    ''' <summary>
+    ''' Walks depth-first, adding each control before its children, so controls inside panels and
+    ''' group boxes are saved too.
+    ''' </summary>
+    Private Function GetCTRLS(ByVal objTOP As Control) As Control()
+        Dim arrRET As New ArrayList
+        For Each objCTRL As Control In objTOP.Controls
+            arrRET.Add(objCTRL)
+            arrRET.AddRange(GetCTRLS(objCTRL))
+        Next
+        Return CType(arrRET.ToArray(GetType(Control)), Control())
+    End Function
+
+    Public Sub 設定読込(ByRef objFRM As Form, ByVal strBUF As String)
+
+
+
+        Dim intp As Integer = 0
+        Dim start As Integer = 0
+        Dim fin As Integer = -1
+        Dim objctrls() As Control
+        Dim val As String = ""
+        Dim objct() As String = {"", ""}
+
+        'ファイル終了在り
+        Do While True
+
+            ' fin starts at -1 so the first line begins at position 1; the +2 steps over the CRLF.
+            ' A last line without a trailing CRLF is not read.
+            start = fin + 2
+            fin = InStr(start, strBUF, vbCrLf)
+            If fin = 0 Then
+                Exit Do
+            End If
+            '値取得
+            val = Mid(strBUF, start, fin - start)
+
+            Try
+                intp = InStr(val, vbTab)
+                ' A line with no tab stops reading every remaining line.
+                If intp = 0 Then Exit Sub
+                '値確認
+                objct(0) = Mid(val, 1, intp - 1)
+                objct(1) = Mid(val, intp + 1)
+                objctrls = objFRM.Controls.Find(objct(0), True)
+                If objctrls.Length > 0 Then
+                    ' The first four characters of the name pick the control type. A failed cast
+                    ' or an unparsable value is caught, shown as a warning, and the next line is
+                    ' read.
+                    Select Case Mid(objct(0), 1, 4)
+                        Case "Chec" : CType(objctrls(0), CheckBox).Checked = CType(objct(1), Boolean)
+                        Case "List" : CType(objctrls(0), ListBox).SelectedIndex = CInt(objct(1))
+                        Case "Text" : CType(objctrls(0), TextBox).Text = objct(1)
+                    End Select
+                End If
+
+            Catch ex As Exception
+                メッセージ(ex.Message, Nothing, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            End Try
+
+        Loop
+
+
+    End Sub
+
+    Public Sub 設定書込(ByVal objFRM As Form, ByVal strFILE As String, ByVal strBUF As String)
+
+        Dim objCTRLS() As Control
+        Dim intCNT As Integer = 0
+        Dim intp As Integer = 0
+
+        Dim val As String = ""
+        Dim obt As String = ""
+        Dim dat As String = ""
+        Dim flg As Boolean = False
+
+        objCTRLS = GetCTRLS(objFRM)
+        ' Lines follow strBUF, each as name, tab, value, CRLF, for example "CheckBox1", tab,
+        ' "True".
+        obt = strBUF
+        For Each objCTRL As Control In objCTRLS
+            flg = True
+            val = objCTRL.Name
+            Select Case Mid(val, 1, 4)
+                Case "Chec" : dat = CStr(CType(objCTRL, CheckBox).Checked)
+                ' This is -1 when nothing is selected, and the reader sets that back.
+                Case "List" : dat = CStr(CType(objCTRL, ListBox).SelectedIndex)
+                Case "Text" : dat = objCTRL.Text
+                Case Else : flg = False
+            End Select
+            If flg = True Then
+                obt = obt & val & vbTab & dat & vbCrLf
+            End If
+        Next
+
+        テキスト書込(strFILE, obt, "Shift_JIS")
+
+    End Sub
+
+End Class
