@@ -70,13 +70,13 @@ Public Class Form1Tests
     End Function
 
     ''' <summary>
-    ''' Adds the client's lines, waits until SofTalk has been run count times and a little longer,
-    ''' and returns the lines that it logged meanwhile.
+    ''' Adds the client's lines, waits until SofTalk has been run and a little longer, and returns
+    ''' the lines that it logged meanwhile.
     ''' </summary>
-    Private Shared Function Say(ByVal count As Integer, ByVal ParamArray lines() As String) As String()
+    Private Shared Function Say(ByVal ParamArray lines() As String) As String()
         Dim before As Integer = Spoken().Length
         File.AppendAllLines(ClientFile, lines)
-        Assert.True(WaitFor(Function() Spoken().Length >= before + count))
+        Assert.True(WaitFor(Function() Spoken().Length > before))
         Dim settled As Date = Date.Now.AddMilliseconds(500)
         WaitFor(Function() Date.Now > settled)
         Return Spoken().Skip(before).ToArray()
@@ -120,14 +120,14 @@ Public Class Form1Tests
         Assert.Equal(Color.Red, Status(form).BackColor)
         ' A restarted client is attached again, and its next line is read once.
         StartClient(form)
-        Assert.Equal({"/T:0" & vbTab & "/W:again"}, Say(1, Line("cmsReceived", "someone", "Bob", "again")))
+        Assert.Equal({"/T:0" & vbTab & "/W:again"}, Say(Line("cmsReceived", "someone", "Bob", "again")))
     End Sub
 
     <Fact>
     Public Sub ReceivedMessageIsReadWithThePartnersRow()
         Dim form As Form = Open()
         StartClient(form)
-        Assert.Equal({"/T:2" & vbTab & "/W:hello there"}, Say(1, Line("cmsReceived", "Name2 chat", "Bob", "hello there")))
+        Assert.Equal({"/T:2" & vbTab & "/W:hello there"}, Say(Line("cmsReceived", "Name2 chat", "Bob", "hello there")))
     End Sub
 
     <Fact>
@@ -136,13 +136,13 @@ Public Class Form1Tests
         Find(Of TextBox)(form, "TextBox2_3").Text = "yuki"
         Find(Of TextBox)(form, "TextBox2_5").Text = "Yuki Tanaka"
         StartClient(form)
-        Assert.Equal({"/T:3" & vbTab & "/W:a"}, Say(1, Line("cmsReceived", "YUKI", "Bob", "a")))
-        Assert.Equal({"/T:5" & vbTab & "/W:b"}, Say(1, Line("cmsReceived", "yuki tanaka and friends", "Bob", "b")))
-        Assert.Equal({"/T:0" & vbTab & "/W:c"}, Say(1, Line("cmsReceived", "my yuki", "Bob", "c")))
+        Assert.Equal({"/T:3" & vbTab & "/W:a"}, Say(Line("cmsReceived", "YUKI", "Bob", "a")))
+        Assert.Equal({"/T:5" & vbTab & "/W:b"}, Say(Line("cmsReceived", "yuki tanaka and friends", "Bob", "b")))
+        Assert.Equal({"/T:0" & vbTab & "/W:c"}, Say(Line("cmsReceived", "my yuki", "Bob", "c")))
         ' Sent messages are skipped while the box is clear, else read with row 0.
-        Assert.Equal({"/T:0" & vbTab & "/W:e"}, Say(1, Line("cmsSent", "yuki", "Me", "d"), Line("cmsReceived", "other", "Bob", "e")))
+        Assert.Equal({"/T:0" & vbTab & "/W:e"}, Say(Line("cmsSent", "yuki", "Me", "d"), Line("cmsReceived", "other", "Bob", "e")))
         Find(Of CheckBox)(form, "CheckBox1").Checked = True
-        Assert.Equal({"/T:0" & vbTab & "/W:g"}, Say(1, Line("cmsSending", "yuki", "Me", "f"), Line("cmsSent", "yuki", "Me", "g")))
+        Assert.Equal({"/T:0" & vbTab & "/W:g"}, Say(Line("cmsSending", "yuki", "Me", "f"), Line("cmsSent", "yuki", "Me", "g")))
     End Sub
 
     <Fact>
@@ -151,7 +151,7 @@ Public Class Form1Tests
         Find(Of TextBox)(form, "TextBox1_0").Text = "/N:$name /M:$MYNAME /W:$MSG"
         StartClient(form)
         Assert.Equal({String.Join(vbTab, "/N:chat one", "/M:Al ""B""\", "/W:say ""hi"" to C:\x\ and $NAME")},
-                     Say(1, Line("cmsReceived", "chat one", "Al ""B""\", "say ""hi"" to C:\x\ and $NAME")))
+                     Say(Line("cmsReceived", "chat one", "Al ""B""\", "say ""hi"" to C:\x\ and $NAME")))
     End Sub
 
     <Fact>
