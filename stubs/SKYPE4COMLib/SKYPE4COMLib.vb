@@ -65,9 +65,9 @@ Namespace SKYPE4COMLib
         End Function
 
         Private Sub ReadNewLines(ByVal state As Object)
-            ' A client that has stopped since Attach raises nothing until the next Attach.
-            If (Not Client.IsRunning OrElse Client.Stopped) Then Return
             Dim lines() As String = ReadLines()
+            ' A client that has stopped since Attach raises nothing until the next Attach.
+            If (Client.Stopped) Then Return
             For i As Integer = LinesRead To lines.Length - 1
                 LinesRead = i + 1
                 Dim fields() As String = lines(i).Split(New Char() {ControlChars.Tab}, 4)
