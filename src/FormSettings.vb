@@ -52,7 +52,7 @@ Public Class FormSettings
                     Select Case Mid(objct(0), 1, 4)
                         Case "Chec" : CType(objctrls(0), CheckBox).Checked = CType(objct(1), Boolean)
                         Case "List" : CType(objctrls(0), ListBox).SelectedIndex = CInt(objct(1))
-                        Case "Text" : CType(objctrls(0), TextBox).Text = objct(1)
+                        Case "Text" : CType(objctrls(0), TextBox).Text = Replace(objct(1), vbLf, vbCrLf)
                     End Select
                 End If
 
@@ -78,7 +78,8 @@ Public Class FormSettings
 
         objCTRLS = GetCTRLS(objFRM)
         ' Lines follow strBUF, each as name, tab, value, CRLF, for example "CheckBox1", tab,
-        ' "True".
+        ' "True". Each line break in a text (CRLF, CR or LF) is written as LF so that the value stays
+        ' on its line, and the reader turns it back into CRLF.
         obt = strBUF
         For Each objCTRL As Control In objCTRLS
             flg = True
@@ -87,7 +88,7 @@ Public Class FormSettings
                 Case "Chec" : dat = CStr(CType(objCTRL, CheckBox).Checked)
                 ' This is -1 when nothing is selected, and the reader sets that back.
                 Case "List" : dat = CStr(CType(objCTRL, ListBox).SelectedIndex)
-                Case "Text" : dat = objCTRL.Text
+                Case "Text" : dat = Replace(Replace(objCTRL.Text, vbCrLf, vbLf), vbCr, vbLf)
                 Case Else : flg = False
             End Select
             If flg = True Then
@@ -95,7 +96,9 @@ Public Class FormSettings
             End If
         Next
 
-        テキスト書込(strFILE, obt, "Shift_JIS")
+        If (テキスト書込(strFILE, obt, "Shift_JIS") = False) Then
+            メッセージ("設定を保存できませんでした" & vbCrLf & strFILE, Nothing, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        End If
 
     End Sub
 

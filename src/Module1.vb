@@ -63,13 +63,12 @@ Module Module1
     Public Function テキスト書込(ByVal strNAM As String , _
                                  ByVal strBUF As String , _
                                  Optional ByVal strENC As String = strSJIS) As Boolean
-        Dim SWR As System.IO.StreamWriter
-
         Try
-            ' False means an existing file is replaced, not appended to.
-            SWR = New System.IO.StreamWriter(strNAM , False , System.Text.Encoding.GetEncoding(strENC))
-            SWR.Write(strBUF)
-            SWR.Close()
+            ' False means an existing file is replaced, not appended to. Using closes the file when
+            ' the write fails too.
+            Using SWR As New System.IO.StreamWriter(strNAM , False , System.Text.Encoding.GetEncoding(strENC))
+                SWR.Write(strBUF)
+            End Using
             テキスト書込 = True
         Catch ex As System.Exception
             テキスト書込 = False

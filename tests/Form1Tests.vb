@@ -175,10 +175,12 @@ Public Class Form1Tests
         Dim form As Form = Open()
         Find(Of CheckBox)(form, "CheckBox1").Checked = True
         Find(Of ListBox)(form, "ListBox1").SelectedIndex = 0
+        Find(Of TextBox)(form, "TextBox1_0").Text = "/T:0" & vbCrLf & "/W:$MSG"
         Find(Of TextBox)(form, "TextBox1_4").Text = "/T:9 /W:$MSG"
         Find(Of TextBox)(form, "TextBox2_4").Text = "ゆき"
         form.Close()
         form = Open()
+        Assert.Equal("/T:0" & vbCrLf & "/W:$MSG", Find(Of TextBox)(form, "TextBox1_0").Text)
         Assert.True(Find(Of CheckBox)(form, "CheckBox1").Checked)
         Assert.Equal(0, Find(Of ListBox)(form, "ListBox1").SelectedIndex)
         Assert.Equal("/T:9 /W:$MSG", Find(Of TextBox)(form, "TextBox1_4").Text)
