@@ -2,7 +2,7 @@ Public Class Form1
     Private Const Version As Long = 0
     Private IniFile As String
     Private Setting As FormSettings
-    Private Attach As Boolean
+    Private Attached As Boolean
     Private Directory As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
     Private SofTalk As String = "SofTalk.exe"
     Private TextList(1) As ArrayList
@@ -17,34 +17,34 @@ Public Class Form1
                 Dim flgSENT As Boolean = (Status = SKYPE4COMLib.TChatMessageStatus.cmsSent)
                 If (flgSENT And Not CheckBox1.Checked) Then Exit Select
 
-                Dim VBSH As Microsoft.VisualBasic.AppWinStyle
+                Dim style As Microsoft.VisualBasic.AppWinStyle
                 ' List indexes 0 to 4 equal the AppWinStyle values, but MinimizedNoFocus is 6, so
                 ' the last entry (index 5) is mapped by hand.
                 If (Me.ListBox1.SelectedIndex = 5) Then
-                    VBSH = Microsoft.VisualBasic.AppWinStyle.MinimizedNoFocus
+                    style = Microsoft.VisualBasic.AppWinStyle.MinimizedNoFocus
                 Else
-                    VBSH = Me.ListBox1.SelectedIndex
+                    style = Me.ListBox1.SelectedIndex
                 End If
 
-                Dim STR As String = Me.TextBox1_0.Text
+                Dim options As String = Me.TextBox1_0.Text
                 ' Rows 1 to 7 are partner rows. A later row that also matches overrides an earlier
                 ' one, and an empty name box matches every chat because InStr with an empty search
                 ' string returns 1. Sent messages always use row 0.
                 For i As Integer = 1 To 7
                     If (flgSENT) Then Exit For
                     ' Case-insensitive prefix test on the chat's friendly name.
-                    If InStr(pMessage.Chat.FriendlyName, CType(TextList(1)(i), TextBox).Text, CompareMethod.Text) = 1 Then STR = CType(TextList(0)(i), TextBox).Text
+                    If InStr(pMessage.Chat.FriendlyName, CType(TextList(1)(i), TextBox).Text, CompareMethod.Text) = 1 Then options = CType(TextList(0)(i), TextBox).Text
                 Next
 
                 ' Every value except the timestamp is quoted as one argument. Example: "/W:$MSG"
                 ' with the body say "hi" becomes /W:"say \"hi\"".
-                STR = ExpandTemplate(STR, _
+                options = ExpandTemplate(options, _
                                      New String() {"$NAME", "$TIME", "$MYNAME", "$MSG"}, _
                                      New String() {QuoteArgument(pMessage.Chat.FriendlyName), _
                                                    CStr(pMessage.Timestamp), _
                                                    QuoteArgument(pMessage.FromDisplayName), _
                                                    QuoteArgument(pMessage.Body)})
-                Shell(Directory & "\" & SofTalk & " " & STR, VBSH)
+                Shell(Directory & "\" & SofTalk & " " & options, style)
             Case SKYPE4COMLib.TChatMessageStatus.cmsSending
         End Select
     End Sub
@@ -107,7 +107,7 @@ Public Class Form1
     End Function
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim STR As String = ""
+        Dim strBUF As String = ""
         str名前 = "SkypeTool"
         Setting = New FormSettings
         Skype = New SKYPE4COMLib.Skype
@@ -122,41 +122,41 @@ Public Class Form1
         TextList(1).Add(Me.TextBox2_0)
 
         Label1.Text = ""
-        Dim tmp1 As TextBox, tmp2 As TextBox
+        Dim above As TextBox, box As TextBox
         ' Builds rows 1 to 7 in both columns by copying the box above, so TextList(k-1)(i) sits 6
         ' pixels below TextList(k-1)(i-1).
         For i As Integer = 1 To 7
             For k As Integer = 1 To 2
-                tmp1 = CType(TextList(k - 1)(i - 1), TextBox)
-                tmp2 = New TextBox
-                tmp2.Visible = True
-                tmp2.Width = tmp1.Width
-                tmp2.Left = tmp1.Left
-                tmp2.Top = tmp1.Top + tmp1.Height + 6
-                tmp2.Name = "TextBox" & k & "_" & i
+                above = CType(TextList(k - 1)(i - 1), TextBox)
+                box = New TextBox
+                box.Visible = True
+                box.Width = above.Width
+                box.Left = above.Left
+                box.Top = above.Top + above.Height + 6
+                box.Name = "TextBox" & k & "_" & i
                 If (k = 1) Then
-                    tmp2.Text = "/T:" & i & " /W:$MSG"
+                    box.Text = "/T:" & i & " /W:$MSG"
                 Else
-                    tmp2.Text = "Name" & i
+                    box.Text = "Name" & i
                 End If
-                TextList(k - 1).Add(tmp2)
-                Me.Controls.Add(tmp2)
+                TextList(k - 1).Add(box)
+                Me.Controls.Add(box)
             Next k
         Next i
 
         Me.TextBox2_0.Enabled = False
 
         IniFile = Directory & "\" & str名前 & ".ini"
-        テキスト読込(IniFile, STR)
+        テキスト読込(IniFile, strBUF)
         ' The first line is the header written on closing, and only the text after it is passed
-        ' on. A missing file leaves STR empty.
-        Setting.設定読込(Me, Mid(STR, InStr(STR, vbCrLf) + 2))
+        ' on. A missing file leaves strBUF empty.
+        Setting.設定読込(Me, Mid(strBUF, InStr(strBUF, vbCrLf) + 2))
     End Sub
 
     Private Sub Form1_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' Header line: name, tab, version.
-        Dim STR As String = str名前 & vbTab & Version & vbCrLf
-        Setting.設定書込(Me, IniFile, STR)
+        Dim header As String = str名前 & vbTab & Version & vbCrLf
+        Setting.設定書込(Me, IniFile, header)
         Setting = Nothing
         Skype = Nothing
         TextList(0) = Nothing
@@ -173,15 +173,15 @@ Public Class Form1
         ElseIf (Me.Skype.Client.IsRunning) Then
             ' Attach once per client run. The flag is cleared when the client stops, so a
             ' restarted client is attached again.
-            If (Not (Attach)) Then
+            If (Not (Attached)) Then
                 Me.Skype.Attach(7, False)
-                Attach = True
+                Attached = True
             End If
 
             Me.Label1.Text = "スカイプ実行中"
             Me.Label1.BackColor = Color.Blue
         Else
-            Attach = False
+            Attached = False
             Me.Label1.Text = "スカイプ未起動"
         End If
     End Sub
