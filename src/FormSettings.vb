@@ -21,8 +21,8 @@ Public Class FormSettings
         Dim start As Integer = 0
         Dim fin As Integer = -1
         Dim objctrls() As Control
-        Dim val As String = ""
-        Dim objct() As String = {"", ""}
+        Dim line As String = ""
+        Dim pair() As String = {"", ""}
 
         'ファイル終了在り
         Do While True
@@ -35,24 +35,24 @@ Public Class FormSettings
                 Exit Do
             End If
             '値取得
-            val = Mid(strBUF, start, fin - start)
+            line = Mid(strBUF, start, fin - start)
 
             Try
-                intp = InStr(val, vbTab)
+                intp = InStr(line, vbTab)
                 ' A line with no tab stops reading every remaining line.
                 If intp = 0 Then Exit Sub
                 '値確認
-                objct(0) = Mid(val, 1, intp - 1)
-                objct(1) = Mid(val, intp + 1)
-                objctrls = objFRM.Controls.Find(objct(0), True)
+                pair(0) = Mid(line, 1, intp - 1)
+                pair(1) = Mid(line, intp + 1)
+                objctrls = objFRM.Controls.Find(pair(0), True)
                 If objctrls.Length > 0 Then
                     ' The first four characters of the name pick the control type. A failed cast
                     ' or an unparsable value is caught, shown as a warning, and the next line is
                     ' read.
-                    Select Case Mid(objct(0), 1, 4)
-                        Case "Chec" : CType(objctrls(0), CheckBox).Checked = CType(objct(1), Boolean)
-                        Case "List" : CType(objctrls(0), ListBox).SelectedIndex = CInt(objct(1))
-                        Case "Text" : CType(objctrls(0), TextBox).Text = Replace(objct(1), vbLf, vbCrLf)
+                    Select Case Mid(pair(0), 1, 4)
+                        Case "Chec" : CType(objctrls(0), CheckBox).Checked = CType(pair(1), Boolean)
+                        Case "List" : CType(objctrls(0), ListBox).SelectedIndex = CInt(pair(1))
+                        Case "Text" : CType(objctrls(0), TextBox).Text = Replace(pair(1), vbLf, vbCrLf)
                     End Select
                 End If
 
@@ -68,11 +68,9 @@ Public Class FormSettings
     Public Sub 設定書込(ByVal objFRM As Form, ByVal strFILE As String, ByVal strBUF As String)
 
         Dim objCTRLS() As Control
-        Dim intCNT As Integer = 0
-        Dim intp As Integer = 0
 
-        Dim val As String = ""
-        Dim obt As String = ""
+        Dim name As String = ""
+        Dim output As String = ""
         Dim dat As String = ""
         Dim flg As Boolean = False
 
@@ -80,11 +78,11 @@ Public Class FormSettings
         ' Lines follow strBUF, each as name, tab, value, CRLF, for example "CheckBox1", tab,
         ' "True". Each line break in a text (CRLF, CR or LF) is written as LF so that the value stays
         ' on its line, and the reader turns it back into CRLF.
-        obt = strBUF
+        output = strBUF
         For Each objCTRL As Control In objCTRLS
             flg = True
-            val = objCTRL.Name
-            Select Case Mid(val, 1, 4)
+            name = objCTRL.Name
+            Select Case Mid(name, 1, 4)
                 Case "Chec" : dat = CStr(CType(objCTRL, CheckBox).Checked)
                 ' This is -1 when nothing is selected, and the reader sets that back.
                 Case "List" : dat = CStr(CType(objCTRL, ListBox).SelectedIndex)
@@ -92,11 +90,11 @@ Public Class FormSettings
                 Case Else : flg = False
             End Select
             If flg = True Then
-                obt = obt & val & vbTab & dat & vbCrLf
+                output = output & name & vbTab & dat & vbCrLf
             End If
         Next
 
-        If (テキスト書込(strFILE, obt, "Shift_JIS") = False) Then
+        If (テキスト書込(strFILE, output) = False) Then
             メッセージ("設定を保存できませんでした" & vbCrLf & strFILE, Nothing, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End If
 
